@@ -31,8 +31,7 @@ Public Module modOptions
         'IM
         Dim myIMFont As Font
         ''' <summary>
-        ''' No defaults are set, so unassigned colours stay Color.Empty and unassigned fonts stay
-        ''' Nothing.
+        ''' LoadOptions sets the fonts and colours to defaults where no options were saved.
         ''' </summary>
         Dim myIMFC As Color
         Dim IMFont As Font
@@ -59,5 +58,48 @@ Public Module modOptions
         Dim IMWindowSize As Size
 
     End Structure
+
+    ' The file the options are saved in, in the user's application data folder.
+    Private ReadOnly Property OptionsFile() As String
+        Get
+            Return IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Sabre", "Options.dat")
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Reads the options saved at the last exit, or sets the defaults where none were saved.
+    ''' </summary>
+    Public Sub LoadOptions()
+        If IO.File.Exists(OptionsFile) Then
+            Using Stream As IO.FileStream = IO.File.OpenRead(OptionsFile)
+                Options = CType(New Runtime.Serialization.Formatters.Binary.BinaryFormatter().Deserialize(Stream), OptionsStruct)
+            End Using
+            Exit Sub
+        End If
+        Options = New OptionsStruct
+        With Options
+            .Port = 4569
+            .usrName = Environment.UserName
+            .myIMFont = New Font(FontFamily.GenericSansSerif, 9)
+            .myIMFC = Color.Navy
+            .IMFont = New Font(FontFamily.GenericSansSerif, 9)
+            .IMFC = Color.Black
+            .IMBC = Color.White
+            .IMWindowSize = New Size(372, 338)
+            .IMWindowPoint = New Point(100, 100)
+            .IMSounds = True
+            .IMFlash = True
+        End With
+    End Sub
+
+    ''' <summary>
+    ''' Saves the options to the file that LoadOptions reads.
+    ''' </summary>
+    Public Sub SaveOptions()
+        IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(OptionsFile))
+        Using Stream As IO.FileStream = IO.File.Create(OptionsFile)
+            Call New Runtime.Serialization.Formatters.Binary.BinaryFormatter().Serialize(Stream, Options)
+        End Using
+    End Sub
 
 End Module
