@@ -19,7 +19,10 @@ Partial Class frmMain
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container()
         Me.lvwUsers = New System.Windows.Forms.ListView()
+        Me.tmrReceive = New System.Windows.Forms.Timer(Me.components)
+        Me.tmrAnnounce = New System.Windows.Forms.Timer(Me.components)
         Me.SuspendLayout()
         '
         'lvwUsers
@@ -30,6 +33,14 @@ Partial Class frmMain
         Me.lvwUsers.Sorting = System.Windows.Forms.SortOrder.Ascending
         Me.lvwUsers.TabIndex = 0
         Me.lvwUsers.View = System.Windows.Forms.View.List
+        '
+        'tmrReceive
+        '
+        Me.tmrReceive.Interval = 100
+        '
+        'tmrAnnounce
+        '
+        Me.tmrAnnounce.Interval = 3000
         '
         'frmMain
         '
@@ -44,4 +55,6 @@ Partial Class frmMain
     End Sub
 
     Friend WithEvents lvwUsers As System.Windows.Forms.ListView
+    Friend WithEvents tmrReceive As System.Windows.Forms.Timer
+    Friend WithEvents tmrAnnounce As System.Windows.Forms.Timer
 End Class
