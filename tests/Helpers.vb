@@ -51,33 +51,39 @@ Friend Class Peer
 End Class
 
 ''' <summary>
-''' Answers the next modal dialog the program opens: types Typed into its text box, if given, and
-''' clicks Button. Title and Message tell what it showed.
+''' Answers the modal dialogs the program opens, in turn: each answer clicks its Button, after
+''' typing Typed into the dialog's text box where given. Titles and Messages tell what they showed.
 ''' </summary>
 Friend Class Dialog
     Implements IDisposable
-    Friend Title As String
-    Friend Message As String
-    Private ReadOnly Button As String
-    Private ReadOnly Typed As String
+    Friend ReadOnly Titles As New List(Of String)
+    Friend ReadOnly Messages As New List(Of String)
+    Private ReadOnly Answers As New Queue(Of String())
     Private WithEvents Watch As New Timer With {.Interval = 50}
 
     Friend Sub New(ByVal Button As String, Optional ByVal Typed As String = Nothing)
-        Me.Button = Button
-        Me.Typed = Typed
+        [Then](Button, Typed)
         Watch.Start()
     End Sub
 
+    ''' <summary>Adds the answer to the dialog after.</summary>
+    Friend Function [Then](ByVal Button As String, Optional ByVal Typed As String = Nothing) As Dialog
+        Answers.Enqueue({Button, Typed})
+        Return Me
+    End Function
+
     Private Sub Watch_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Watch.Tick
-        Dim Box As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Modal)
-        If Box Is Nothing Then Exit Sub
-        Watch.Stop()
-        Title = Box.Text
+        Dim Box As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Modal And f.Visible)
+        If Box Is Nothing Or Answers.Count = 0 Then Exit Sub
+        Dim Answer As String() = Answers.Dequeue()
+        Titles.Add(Box.Text)
         ' Mono's message box paints its text itself; an input box shows it in a label.
         Dim Field As FieldInfo = Box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
-        Message = If(Field IsNot Nothing, CStr(Field.GetValue(Box)), Box.Controls.OfType(Of Label).First().Text)
-        If Typed IsNot Nothing Then Box.Controls.OfType(Of TextBox).First().Text = Typed
-        Box.Controls.OfType(Of Button).First(Function(b) b.Text = Button).PerformClick()
+        Messages.Add(If(Field IsNot Nothing, CStr(Field.GetValue(Box)), Box.Controls.OfType(Of Label).Select(Function(l) l.Text).FirstOrDefault()))
+        If Answer(1) IsNot Nothing Then
+            Box.Controls.Cast(Of Control).First(Function(c) TypeOf c Is TextBox OrElse (TypeOf c Is ComboBox AndAlso CType(c, ComboBox).DropDownStyle = ComboBoxStyle.DropDown)).Text = Answer(1)
+        End If
+        Box.Controls.OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = Answer(0)).PerformClick()
     End Sub
 
     Friend Sub Dispose() Implements IDisposable.Dispose
@@ -95,6 +101,8 @@ Public MustInherit Class ProgramTest
     Friend ReadOnly Peer As Peer
 
     Protected Sub New()
+        ' Each test starts from the default options.
+        IO.File.Delete(IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Sabre", "Options.dat"))
         Main.Show()
         Peer = New Peer("127.0.0.2")
     End Sub
@@ -111,17 +119,16 @@ Public MustInherit Class ProgramTest
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        For Each Form As frmIM In colIMForms.Cast(Of frmIM).ToList()
-            Form.Close()
-        Next
         For Each User As clsUser In colUsers.Cast(Of clsUser).ToList()
             User.Remove()
+        Next
+        For Each Form As Form In Application.OpenForms.Cast(Of Form).ToList()
+            Form.Close()
         Next
         colBlock.Clear()
         MyAway = False
         SilentMode = False
         RequestedInfo = Nothing
-        Main.Close()
         Peer.Dispose()
     End Sub
 End Class

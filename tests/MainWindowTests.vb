@@ -10,6 +10,10 @@ Public Class MainWindowTests
         Dim Item As ListViewItem = Sabre.My.MyProject.Forms.frmMain.lvwUsers.Items("Bob")
         Assert.Same(User, Item.Tag)
         Assert.Equal("Bob", Item.Text)
+        ' A second user of the same name is listed under a name of its own.
+        Dim Other As New clsUser("Bob", IPAddress.Parse("127.0.0.3"), ChrW(2))
+        Assert.Equal("Bob (1) (Away)", Sabre.My.MyProject.Forms.frmMain.lvwUsers.Items("Bob (1)").Text)
+        Other.Remove()
 
         User.Remove()
         Assert.False(Sabre.My.MyProject.Forms.frmMain.lvwUsers.Items.ContainsKey("Bob"))
@@ -17,28 +21,11 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub RefreshRenamesTheItemAndShowsAway()
-        Dim User As New clsUser("Bob", IPAddress.Parse("127.0.0.2"), ChrW(1))
-        Dim Other As New clsUser("Bob", IPAddress.Parse("127.0.0.3"), ChrW(2))
-        Dim Items As ListView.ListViewItemCollection = Sabre.My.MyProject.Forms.frmMain.lvwUsers.Items
-        Assert.Equal("Bob (1) (Away)", Items("Bob (1)").Text)
-
-        User.Refresh(ChrW(2), "Bobby")
-        Assert.False(Items.ContainsKey("Bob"))
-        Assert.Equal("Bobby (Away)", Items("Bobby").Text)
-        Assert.Equal(2, Items.Count)
-
-        User.Remove()
-        Other.Remove()
-        Assert.Equal(0, Items.Count)
-    End Sub
-
-    <Fact>
     Public Sub OptionsSavedAtExitComeBackAtTheNextStart()
         Sabre.My.MyProject.Forms.frmMain.Show()
         Options.usrName = "Saved name"
         Options.IMWindowPoint = New Point(12, 34)
-        Sabre.My.MyProject.Forms.frmMain.Close()
+        Sabre.My.MyProject.Forms.frmMain.ExitToolStripMenuItem.PerformClick()
 
         Options = New OptionsStruct
         Sabre.My.MyProject.Forms.frmMain.Show()

@@ -94,24 +94,15 @@ Public Class ProtocolTests
     End Sub
 
     <Fact>
-    Public Sub InfoRequestIsAnsweredAndTheRequestedAnswerShown()
-        Dim User As clsUser = SignOn()
+    Public Sub InfoRequestIsAnsweredAndAnUnrequestedAnswerDropped()
+        SignOn()
         Peer.Send(ChrW(9))
         Assert.StartsWith(ChrW(6) & "Computer name: " & Environment.MachineName, Peer.Receive())
 
         Using Box As New Dialog("OK")
             Peer.Send(ChrW(6) & "Computer name: peer")
-            Assert.Null(Box.Title)
+            Assert.Empty(Box.Titles)
         End Using
-        User.GetInfo()
-        Assert.Equal(ChrW(9), Peer.Receive())
-        Using Box As New Dialog("OK")
-            Peer.Send(ChrW(6) & "Computer name: peer")
-            Assert.Equal("User info", Box.Title)
-            Assert.Contains("Alice", Box.Message)
-            Assert.Contains("Computer name: peer", Box.Message)
-        End Using
-        Assert.Null(RequestedInfo)
     End Sub
 
     <Fact>

@@ -25,6 +25,10 @@ Partial Class frmIM
         Me.tmrFlash = New System.Windows.Forms.Timer(Me.components)
         Me.MenuStrip1 = New System.Windows.Forms.MenuStrip()
         Me.IMToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.GetInfoToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ShowIPAddressToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.BlockToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.LinkLocalNetworkFileToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.CloseToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.OptionsToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.PreventFocusStealToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
@@ -64,10 +68,34 @@ Partial Class frmIM
         '
         'IMToolStripMenuItem
         '
-        Me.IMToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.CloseToolStripMenuItem})
+        Me.IMToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.GetInfoToolStripMenuItem, Me.ShowIPAddressToolStripMenuItem, Me.BlockToolStripMenuItem, Me.LinkLocalNetworkFileToolStripMenuItem, Me.CloseToolStripMenuItem})
         Me.IMToolStripMenuItem.Name = "IMToolStripMenuItem"
         Me.IMToolStripMenuItem.Size = New System.Drawing.Size(33, 20)
         Me.IMToolStripMenuItem.Text = "IM"
+        '
+        'GetInfoToolStripMenuItem
+        '
+        Me.GetInfoToolStripMenuItem.Name = "GetInfoToolStripMenuItem"
+        Me.GetInfoToolStripMenuItem.Size = New System.Drawing.Size(220, 22)
+        Me.GetInfoToolStripMenuItem.Text = "Get info"
+        '
+        'ShowIPAddressToolStripMenuItem
+        '
+        Me.ShowIPAddressToolStripMenuItem.Name = "ShowIPAddressToolStripMenuItem"
+        Me.ShowIPAddressToolStripMenuItem.Size = New System.Drawing.Size(220, 22)
+        Me.ShowIPAddressToolStripMenuItem.Text = "Show IP address"
+        '
+        'BlockToolStripMenuItem
+        '
+        Me.BlockToolStripMenuItem.Name = "BlockToolStripMenuItem"
+        Me.BlockToolStripMenuItem.Size = New System.Drawing.Size(220, 22)
+        Me.BlockToolStripMenuItem.Text = "Block"
+        '
+        'LinkLocalNetworkFileToolStripMenuItem
+        '
+        Me.LinkLocalNetworkFileToolStripMenuItem.Name = "LinkLocalNetworkFileToolStripMenuItem"
+        Me.LinkLocalNetworkFileToolStripMenuItem.Size = New System.Drawing.Size(220, 22)
+        Me.LinkLocalNetworkFileToolStripMenuItem.Text = "Link local network file..."
         '
         'CloseToolStripMenuItem
         '
@@ -167,6 +195,10 @@ Partial Class frmIM
     Friend WithEvents MenuStrip1 As System.Windows.Forms.MenuStrip
     Friend WithEvents IMToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents CloseToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents GetInfoToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ShowIPAddressToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents BlockToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents LinkLocalNetworkFileToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents OptionsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents EnableIMSoundsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ChangeIMFontToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem

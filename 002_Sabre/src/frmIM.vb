@@ -221,11 +221,11 @@ Friend Class frmIM
     Private Sub SendFileToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
     End Sub
 
-    Private Sub GetInfoToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub GetInfoToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GetInfoToolStripMenuItem.Click
         objUser.GetInfo()
     End Sub
 
-    Private Sub BlockToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub BlockToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BlockToolStripMenuItem.Click
         objUser.BlockUser()
 
     End Sub
@@ -269,7 +269,7 @@ Friend Class frmIM
         End With
     End Sub
 
-    Private Sub ShowIPAddressToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ShowIPAddressToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ShowIPAddressToolStripMenuItem.Click
         objUser.ShowIP()
     End Sub
 
@@ -385,7 +385,7 @@ Friend Class frmIM
         End Try
     End Sub
 
-    Private Sub LinkLocalNetworkFileToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub LinkLocalNetworkFileToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles LinkLocalNetworkFileToolStripMenuItem.Click
 
         Dim strDescription As String = txtIM.SelectedText.Replace(" "c, "_"c)
         Dim OFD As New OpenFileDialog
