@@ -117,8 +117,8 @@ Module modLM
             Case ChrW(5)
                 objUser.Remove()
             Case ChrW(6)
-                ' The answer to GetInfo.
-                If RequestedInfo Is objUser Then
+                ' The answer to GetInfo, from the address it was asked of.
+                If RequestedInfo IsNot Nothing AndAlso RequestedInfo.IPAddress.Equals(IP) Then
                     RequestedInfo = Nothing
                     MsgBox(objUser.VisibleUsername & ChrW(13) & ChrW(10) & ChrW(13) & ChrW(10) & Text, MsgBoxStyle.Information, "User info")
                 End If
