@@ -155,14 +155,6 @@ Public Class CommandTests
         Next
     End Sub
 
-    ''' <summary>Opens the peer's IM window by a message from it.</summary>
-    Private Function OpenIM() As frmIM
-        SignOn()
-        Peer.Send(ChrW(2) & "hi")
-        Peer.Receive()
-        Return CType(colIMForms("127.0.0.2"), frmIM)
-    End Function
-
     Private Sub DoubleClick(ByVal Name As String)
         Main.lvwUsers.Items(Name).Selected = True
         GetType(Control).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Main.lvwUsers, {EventArgs.Empty})

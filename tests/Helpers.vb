@@ -113,6 +113,14 @@ Public MustInherit Class ProgramTest
         Return CType(colUsers(Name), clsUser)
     End Function
 
+    ''' <summary>Opens the peer's IM window by a message from it, once the peer has signed on.</summary>
+    Friend Function OpenIM() As frmIM
+        SignOn()
+        Peer.Send(ChrW(2) & "hi")
+        Peer.Receive()
+        Return CType(colIMForms(Peer.Address.ToString()), frmIM)
+    End Function
+
     ''' <summary>The text of the IM window the program has for the peer.</summary>
     Friend Function IMText() As String
         Return CType(colIMForms(Peer.Address.ToString()), frmIM).txtIM.Text

@@ -63,10 +63,7 @@ Public Class ProtocolTests
 
     ''' <summary>Opens an IM window by a message from the peer, and sends Message from it.</summary>
     Private Function SendFromIMWindow(ByVal Message As String) As frmIM
-        SignOn()
-        Peer.Send(ChrW(2) & "hi")
-        Peer.Receive()
-        Dim IM As frmIM = CType(colIMForms("127.0.0.2"), frmIM)
+        Dim IM As frmIM = OpenIM()
         IM.txtSend.Text = Message
         IM.btnSend.PerformClick()
         Assert.Equal(ChrW(2) & Message, Peer.Receive())
