@@ -121,6 +121,19 @@ Public Class CommandTests
     End Sub
 
     <Fact>
+    Public Sub ClickedLinkToAMissingFileOrAnotherSchemeOpensNothingAndWarns()
+        Dim IM As frmIM = OpenIM()
+        Dim Missing As String = IO.Path.Combine(IO.Path.GetTempPath(), "missing")
+        Using Box As Dialog = New Dialog("OK").Then("OK")
+            ClickLink(IM, "file://" & Missing & "|notes|.txt")
+            ClickLink(IM, "news:comp.lang.basic")
+            Assert.Equal({"Warning", "Warning"}, Box.Titles)
+            Assert.Contains("The linked file was not found: " & Missing & ".txt", Box.Messages(0))
+            Assert.Contains("not a web or mail address", Box.Messages(1))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub OptionsMenuChangesEveryOpenIMWindow()
         SignOn()
         DoubleClick("Alice")
@@ -153,6 +166,10 @@ Public Class CommandTests
             Assert.Equal(Color.Red.ToArgb(), IM.txtIM.BackColor.ToArgb())
             Assert.Equal(14, IM.txtIM.Font.Size)
         Next
+    End Sub
+
+    Private Sub ClickLink(ByVal IM As frmIM, ByVal Link As String)
+        GetType(RichTextBox).GetMethod("OnLinkClicked", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(IM.txtIM, {New LinkClickedEventArgs(Link)})
     End Sub
 
     Private Sub DoubleClick(ByVal Name As String)

@@ -376,12 +376,18 @@ Friend Class frmIM
                 intFirstPipe = sFile.IndexOf("|"c)
                 intSecondPipe = sFile.IndexOf("|"c, intFirstPipe + 1)
                 sFile = sFile.Replace(sFile.Substring(intFirstPipe, intSecondPipe - intFirstPipe + 1), "")
+                ' A peer wrote the link: open only an existing file that it names by its full path.
+                If Not (IO.Path.IsPathRooted(sFile) AndAlso IO.File.Exists(sFile)) Then Throw New IO.FileNotFoundException("The linked file was not found: " & sFile)
                 Process.Start(sFile)
             Else
+                ' Likewise only a web or mail address, never a program or another scheme's handler.
+                Dim Link As Uri = Nothing
+                Dim IsWebOrMail As Boolean = e.LinkText.ToLower.StartsWith("www.") OrElse (Uri.TryCreate(e.LinkText, UriKind.Absolute, Link) AndAlso {Uri.UriSchemeHttp, Uri.UriSchemeHttps, Uri.UriSchemeFtp, Uri.UriSchemeMailto}.Contains(Link.Scheme))
+                If Not IsWebOrMail Then Throw New ArgumentException("This link is not a web or mail address, so it was not opened: " & e.LinkText)
                 Process.Start(e.LinkText)
             End If
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Warning")
         End Try
     End Sub
 
