@@ -61,6 +61,23 @@ Public Class ProtocolTests
         Assert.Null(Peer.Receive(1))
     End Sub
 
+    <Fact>
+    Public Sub MessageWaitsWhileOneIsPendingAndEnterTypesNoLineBreak()
+        Dim IM As frmIM = SendFromIMWindow("hello")
+        IM.txtSend.Text = "again"
+        IM.btnSend.PerformClick()
+        Dim Enter As New KeyEventArgs(Keys.Enter)
+        GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(IM.txtSend, {Enter})
+        Assert.True(Enter.SuppressKeyPress)
+        Assert.Null(Peer.Receive(0.3))
+        Assert.Equal("again", IM.txtSend.Text)
+
+        Peer.Send(ChrW(3) & "5 532")
+        Assert.Contains("): hello", IM.txtIM.Text)
+        IM.btnSend.PerformClick()
+        Assert.Equal(ChrW(2) & "again", Peer.Receive())
+    End Sub
+
     ''' <summary>Opens an IM window by a message from the peer, and sends Message from it.</summary>
     Private Function SendFromIMWindow(ByVal Message As String) As frmIM
         Dim IM As frmIM = OpenIM()

@@ -304,6 +304,7 @@ Friend Class frmIM
     End Property
 
     Public Sub Send_Message(ByVal sender As Object, ByVal e As EventArgs)
+        If locked Then Exit Sub
         If String.IsNullOrEmpty(txtSend.Text) Then Exit Sub
         local = True
         PendingMessage = txtSend.Text
@@ -312,6 +313,7 @@ Friend Class frmIM
     End Sub
 
     Private Sub btnSend_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSend.Click
+        If locked Then Exit Sub
         If String.IsNullOrEmpty(txtSend.Text) Then Exit Sub
         local = True
         PendingMessage = txtSend.Text
@@ -322,6 +324,9 @@ Friend Class frmIM
     Private Sub txtSend_KeyDown_1(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtSend.KeyDown
         If e.KeyCode = Keys.Enter Then
             local = True
+            ' Enter sends; it never goes into the text.
+            e.SuppressKeyPress = True
+            If locked Then Exit Sub
             If String.IsNullOrEmpty(txtSend.Text) Then Exit Sub
             PendingMessage = txtSend.Text
             LockPending()
@@ -392,7 +397,7 @@ Friend Class frmIM
     End Sub
 
     Private Sub LinkLocalNetworkFileToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles LinkLocalNetworkFileToolStripMenuItem.Click
-
+        If locked Then Exit Sub
         Dim strDescription As String = txtIM.SelectedText.Replace(" "c, "_"c)
         Dim OFD As New OpenFileDialog
         If OFD.ShowDialog = Windows.Forms.DialogResult.OK Then
