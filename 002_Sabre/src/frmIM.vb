@@ -203,12 +203,14 @@ Friend Class frmIM
     End Sub
 
     Friend Sub Unlock()
+        local = True
         AddLine(Options.usrName & " (" & Format(Now, "hh:mm:ss tt") & "): " & PendingMessage)
         locked = False
         txtSend.BackColor = SystemColors.Control
     End Sub
 
     Friend Sub LockTimeout()
+        local = True
         AddLine(Options.usrName & " (The delivery of this message could not be verified.) (" & Format(Now, "hh:mm:ss tt") & "): " & PendingMessage)
         locked = False
         txtSend.BackColor = SystemColors.Control
@@ -306,7 +308,6 @@ Friend Class frmIM
     Public Sub Send_Message(ByVal sender As Object, ByVal e As EventArgs)
         If locked Then Exit Sub
         If String.IsNullOrEmpty(txtSend.Text) Then Exit Sub
-        local = True
         PendingMessage = txtSend.Text
         LockPending()
         objUser.SendMessage(PendingMessage)
@@ -315,7 +316,6 @@ Friend Class frmIM
     Private Sub btnSend_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSend.Click
         If locked Then Exit Sub
         If String.IsNullOrEmpty(txtSend.Text) Then Exit Sub
-        local = True
         PendingMessage = txtSend.Text
         LockPending()
         objUser.SendMessage(PendingMessage)
@@ -323,7 +323,6 @@ Friend Class frmIM
 
     Private Sub txtSend_KeyDown_1(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtSend.KeyDown
         If e.KeyCode = Keys.Enter Then
-            local = True
             ' Enter sends; it never goes into the text.
             e.SuppressKeyPress = True
             If locked Then Exit Sub
@@ -411,7 +410,6 @@ Friend Class frmIM
              "file://" & strPath & strFilename & "|\v0 " & strDescription & _
             "\v " & "|" & strExtension & " \v0 " & "}"
             If String.IsNullOrEmpty(rtf) Then Exit Sub
-            local = True
             PendingMessage = rtf
             LockPending()
             objUser.SendMessage(PendingMessage)
