@@ -8,6 +8,8 @@ Friend Class frmIM
     Private locked As Boolean = False
 
     Private WithEvents fontdialog As New FontDialog
+    ' True while fontdialog changes the user's own IM font, False while it changes the IM font.
+    Private myfont As Boolean = False
     Private counter As Integer = 0
 
     ''' <summary>
@@ -242,6 +244,11 @@ Friend Class frmIM
     End Sub
 
     Private Sub fontdialog_Apply(ByVal sender As Object, ByVal e As System.EventArgs) Handles fontdialog.Apply
+        If myfont Then
+            Options.myIMFont = fontdialog.Font
+            Options.myIMFC = fontdialog.Color
+            Exit Sub
+        End If
         For Each f As Form In colIMForms
             With CType(f, frmIM)
                 .txtIM.Font = fontdialog.Font
@@ -335,6 +342,7 @@ Friend Class frmIM
 
     Private Sub ChangeIMFontToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ChangeIMFontToolStripMenuItem.Click
 
+        myfont = False
         With fontdialog
             .Reset()
             .Font = Options.IMFont
@@ -346,13 +354,13 @@ Friend Class frmIM
             .ShowColor = True
             .ShowEffects = True
             If .ShowDialog = Windows.Forms.DialogResult.OK Then
-                Options.IMFont = fontdialog.Font
-                Options.IMFC = fontdialog.Color
+                fontdialog_Apply(fontdialog, EventArgs.Empty)
             End If
         End With
     End Sub
 
     Private Sub ChageMyIMFontToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ChageMyIMFontToolStripMenuItem.Click
+        myfont = True
         With fontdialog
             .Reset()
             .Font = Options.myIMFont
