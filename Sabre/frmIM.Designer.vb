@@ -34,7 +34,7 @@ Partial Class frmIM
         Me.PreventFocusStealToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.EnableIMSoundsToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.EnableIMFlashingToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.ChageMyIMFontToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ChangeMyIMFontToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ChangeIMFontToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ChangeIMBackcolorToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.btnSend = New System.Windows.Forms.Button()
@@ -105,7 +105,7 @@ Partial Class frmIM
         '
         'OptionsToolStripMenuItem
         '
-        Me.OptionsToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.PreventFocusStealToolStripMenuItem, Me.EnableIMSoundsToolStripMenuItem, Me.EnableIMFlashingToolStripMenuItem, Me.ChageMyIMFontToolStripMenuItem, Me.ChangeIMFontToolStripMenuItem, Me.ChangeIMBackcolorToolStripMenuItem})
+        Me.OptionsToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.PreventFocusStealToolStripMenuItem, Me.EnableIMSoundsToolStripMenuItem, Me.EnableIMFlashingToolStripMenuItem, Me.ChangeMyIMFontToolStripMenuItem, Me.ChangeIMFontToolStripMenuItem, Me.ChangeIMBackcolorToolStripMenuItem})
         Me.OptionsToolStripMenuItem.Name = "OptionsToolStripMenuItem"
         Me.OptionsToolStripMenuItem.Size = New System.Drawing.Size(61, 20)
         Me.OptionsToolStripMenuItem.Text = "Options"
@@ -128,11 +128,11 @@ Partial Class frmIM
         Me.EnableIMFlashingToolStripMenuItem.Size = New System.Drawing.Size(196, 22)
         Me.EnableIMFlashingToolStripMenuItem.Text = "Enable IM flashing"
         '
-        'ChageMyIMFontToolStripMenuItem
+        'ChangeMyIMFontToolStripMenuItem
         '
-        Me.ChageMyIMFontToolStripMenuItem.Name = "ChageMyIMFontToolStripMenuItem"
-        Me.ChageMyIMFontToolStripMenuItem.Size = New System.Drawing.Size(196, 22)
-        Me.ChageMyIMFontToolStripMenuItem.Text = "Change My IM font..."
+        Me.ChangeMyIMFontToolStripMenuItem.Name = "ChangeMyIMFontToolStripMenuItem"
+        Me.ChangeMyIMFontToolStripMenuItem.Size = New System.Drawing.Size(196, 22)
+        Me.ChangeMyIMFontToolStripMenuItem.Text = "Change My IM font..."
         '
         'ChangeIMFontToolStripMenuItem
         '
@@ -207,6 +207,6 @@ Partial Class frmIM
     Friend WithEvents EnableIMFlashingToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents btnSend As System.Windows.Forms.Button
     Friend WithEvents txtIM As System.Windows.Forms.RichTextBox
-    Friend WithEvents ChageMyIMFontToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ChangeMyIMFontToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents OFD As System.Windows.Forms.OpenFileDialog
 End Class

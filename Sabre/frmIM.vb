@@ -359,7 +359,7 @@ Friend Class frmIM
         End With
     End Sub
 
-    Private Sub ChageMyIMFontToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ChageMyIMFontToolStripMenuItem.Click
+    Private Sub ChangeMyIMFontToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ChangeMyIMFontToolStripMenuItem.Click
         myfont = True
         With fontdialog
             .Reset()
