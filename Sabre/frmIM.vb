@@ -156,7 +156,7 @@ Friend Class frmIM
 
         StartLine = txtIM.TextLength
         If text.Contains("{\rtf1\ansi") Then
-            str = text.Substring(0, CInt(CStr(text.IndexOf("{\rtf1\ansi")) & vbCrLf))
+            str = text.Substring(0, text.IndexOf("{\rtf1\ansi"))
             txtIM.AppendText(str)
             txtIM.SelectedRtf = text.Substring(text.IndexOf("{\rtf1\ansi"), text.Length - text.IndexOf("{\rtf1\ansi"))
             txtIM.AppendText(vbCrLf)
