@@ -408,7 +408,6 @@ Friend Class frmIM
         Dim strDescription As String = txtIM.SelectedText.Replace(" "c, "_"c)
         Dim OFD As New OpenFileDialog
         If OFD.ShowDialog = Windows.Forms.DialogResult.OK Then
-            Dim f As Font = txtIM.SelectionFont
             Dim strFilename As String = System.IO.Path.GetFileNameWithoutExtension(OFD.FileName).Replace(" ", "_")
             Dim strExtension As String = System.IO.Path.GetExtension(OFD.FileName)
             Dim strPath As String = System.IO.Path.GetDirectoryName(OFD.FileName).Replace("\", "\\").Replace(" ", "_") & "\\"
