@@ -208,7 +208,7 @@ Class clsUser
         Dim i As Integer = 0
         ' Add a counter until the name is free. For example, if "Bob" and "Bob (1)" are taken,
         ' the result is "Bob (2)".
-        While Not (modLM.colUsers.Contains(strProposedName) = False)
+        While modLM.colUsers.Contains(strProposedName)
             i = i + 1
             strProposedName = Username & " (" & i & ")"
         End While
