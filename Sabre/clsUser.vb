@@ -196,7 +196,7 @@ Class clsUser
         UDP_MessageUnicast(IPAddress, ChrW(9))
     End Sub
     Friend Sub ShowIP()
-        MsgBox(VisibleUsername & ChrW(13) & ChrW(10) & ChrW(13) & ChrW(10) & "IP address: " & IPAddress.ToString(), MsgBoxStyle.Information, "User info")
+        MsgBox(VisibleUsername & vbCrLf & vbCrLf & "IP address: " & IPAddress.ToString(), MsgBoxStyle.Information, "User info")
     End Sub
     Friend Sub BlockUser()
         modLM.colBlock.Add(IPAddress.ToString())

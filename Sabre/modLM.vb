@@ -120,12 +120,12 @@ Module modLM
                 ' The answer to GetInfo, from the address it was asked of.
                 If RequestedInfo IsNot Nothing AndAlso RequestedInfo.IPAddress.Equals(IP) Then
                     RequestedInfo = Nothing
-                    MsgBox(objUser.VisibleUsername & ChrW(13) & ChrW(10) & ChrW(13) & ChrW(10) & Text, MsgBoxStyle.Information, "User info")
+                    MsgBox(objUser.VisibleUsername & vbCrLf & vbCrLf & Text, MsgBoxStyle.Information, "User info")
                 End If
             Case ChrW(8)
                 objUser.ReceiveNoVerify(Text)
             Case ChrW(9)
-                UDP_MessageUnicast(IP, ChrW(6) & "Computer name: " & Environment.MachineName & ChrW(13) & ChrW(10) & "Operating system: " & Environment.OSVersion.VersionString)
+                UDP_MessageUnicast(IP, ChrW(6) & "Computer name: " & Environment.MachineName & vbCrLf & "Operating system: " & Environment.OSVersion.VersionString)
         End Select
     End Sub
 End Module
