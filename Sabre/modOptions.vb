@@ -60,7 +60,7 @@ Public Module modOptions
     End Structure
 
     ' The file the options are saved in, in the user's application data folder.
-    Private ReadOnly Property OptionsFile() As String
+    Friend ReadOnly Property OptionsFile() As String
         Get
             Return IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Sabre", "Options.dat")
         End Get

@@ -102,7 +102,7 @@ Public MustInherit Class ProgramTest
 
     Protected Sub New()
         ' Each test starts from the default options.
-        IO.File.Delete(IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Sabre", "Options.dat"))
+        IO.File.Delete(OptionsFile)
         Main.Show()
         Peer = New Peer("127.0.0.2")
     End Sub
